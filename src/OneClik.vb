@@ -73,7 +73,9 @@ Class OneClik
 
         DeleteDC(hMemDC)
 
-        ReleaseDC(Handle, hDcBmp)
+        ReleaseDC(hDesktopWindow, hDcBmp)
+
+        ReleaseDC(hDesktopWindow, hDcDesktop)
 
         ' dis is da code from here uptoe delets obj as here is where we put in da bitmap
 
