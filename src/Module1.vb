@@ -62,6 +62,7 @@ Module Module1
 
         ' Here dst holds the region read from bmpImage, and src is where it lands in bmpCapture.
         grphTemp.DrawImage(bmpImage, src, dst.X, dst.Y, dst.Width, dst.Height, GraphicsUnit.Pixel)
+        grphTemp.Dispose()
 
         Return bmpCapture
     End Function
