@@ -14,9 +14,9 @@ Module Module1
     ''' Win32 RECT layout.
     ''' </summary>
     Structure RECT
-        Dim Left_Renamed As Integer
+        Dim Left As Integer
         Dim Top As Integer
-        Dim Right_Renamed As Integer
+        Dim Right As Integer
         Dim Bottom As Integer
     End Structure
 

@@ -43,7 +43,7 @@ Class OneClik
 
         iResult = GetWindowRect(hDesktopWindow, rc)
 
-        wDesktop = rc.Right_Renamed
+        wDesktop = rc.Right
 
         'need the height
         Dim w As Integer
@@ -51,7 +51,7 @@ Class OneClik
 
         ' The desktop window's rectangle starts at 0,0, so Right and Bottom are the width and
         ' height. A 1920 by 1080 screen gives 1920 and 1080.
-        w = rc.Right_Renamed
+        w = rc.Right
         h = rc.Bottom
 
         hDcBmp = GetWindowDC(hDesktopWindow)
