@@ -105,8 +105,6 @@ Class OneClik
     End Sub
 
     Private Sub OneClik_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        Dim Button As Integer = eventArgs.Button \ &H100000
-        Dim Shift As Integer = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
         ' False stored in a Double becomes 0, which starts the drag.
@@ -120,8 +118,6 @@ Class OneClik
 
     Private Sub OneClik_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
 
-        Dim Button As Integer = eventArgs.Button \ &H100000
-        Dim Shift As Integer = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
         XHi = X
@@ -162,8 +158,6 @@ Class OneClik
 
     Private Sub OneClik_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
 
-        Dim Button As Integer = eventArgs.Button \ &H100000
-        Dim Shift As Integer = System.Windows.Forms.Control.ModifierKeys \ &H10000
         StopDraw = 1
 
         Dim rect2 As Rectangle = New Rectangle(Me.shRect.Left, Me.shRect.Top, Me.shRect.Width, Me.shRect.Height)
