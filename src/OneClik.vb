@@ -107,8 +107,7 @@ Class OneClik
     Private Sub OneClik_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
-        ' False stored in a Double becomes 0, which starts the drag.
-        StopDraw = False
+        StopDraw = 0
         XLo = X
 
         YLo = Y
