@@ -29,8 +29,6 @@ Class OneClik
         Dim hDesktopWindow As IntPtr
         Dim hDcDesktop As IntPtr
         Dim rc As RECT
-        Dim iResult As Integer
-        Dim wDesktop As Integer
         Dim hDcBmp As IntPtr
         Dim hMemDC As IntPtr
         Dim hBMP As IntPtr
@@ -41,9 +39,7 @@ Class OneClik
 
         hDcDesktop = GetDC(hDesktopWindow)
 
-        iResult = GetWindowRect(hDesktopWindow, rc)
-
-        wDesktop = rc.Right
+        GetWindowRect(hDesktopWindow, rc)
 
         'need the height
         Dim w As Integer
