@@ -33,7 +33,7 @@ Class OneClik
         Dim hMemDC As IntPtr
         Dim hBMP As IntPtr
         Dim hBMPOld As IntPtr
-        Dim myWin As System.Drawing.Image
+        Dim bmpScreen As System.Drawing.Image
 
         hDesktopWindow = GetDesktopWindow
 
@@ -75,12 +75,12 @@ Class OneClik
 
         ' dis is da code from here uptoe delets obj as here is where we put in da bitmap
 
-        myWin = Bitmap.FromHbitmap(hBMP)
+        bmpScreen = Bitmap.FromHbitmap(hBMP)
         Width = w
         Height = h
         ' Drawn at 1:1 from the top-left corner (layout None), so a client mouse position is the
         ' same pixel in this image. The crop on mouse release depends on that.
-        BackgroundImage = myWin
+        BackgroundImage = bmpScreen
         ' FromHbitmap made a GDI+ copy, so the background survives deleting the GDI bitmap.
         DeleteObject(hBMP)
 
