@@ -52,16 +52,15 @@ Module Module1
         ' least 1.
         Dim bmpCapture As New Bitmap(CapRectWidth, CapRectHeight, bmpImage.PixelFormat)
         Dim grphTemp As Graphics
-        Dim dst As Rectangle
-        Dim src As Rectangle
+        Dim sourceRect As Rectangle
+        Dim destRect As Rectangle
 
 
-        dst = New Rectangle(capRect.X, capRect.Y, CapRectWidth, CapRectHeight)
+        sourceRect = New Rectangle(capRect.X, capRect.Y, CapRectWidth, CapRectHeight)
         grphTemp = Graphics.FromImage(bmpCapture)
-        src = New Rectangle(0, 0, CapRectWidth, CapRectHeight)
+        destRect = New Rectangle(0, 0, CapRectWidth, CapRectHeight)
 
-        ' Here dst holds the region read from bmpImage, and src is where it lands in bmpCapture.
-        grphTemp.DrawImage(bmpImage, src, dst.X, dst.Y, dst.Width, dst.Height, GraphicsUnit.Pixel)
+        grphTemp.DrawImage(bmpImage, destRect, sourceRect.X, sourceRect.Y, sourceRect.Width, sourceRect.Height, GraphicsUnit.Pixel)
         grphTemp.Dispose()
 
         Return bmpCapture
