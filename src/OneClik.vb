@@ -155,10 +155,10 @@ Class OneClik
 
         StopDraw = 1
 
-        Dim rect2 As Rectangle = New Rectangle(Me.shRect.Left, Me.shRect.Top, Me.shRect.Width, Me.shRect.Height)
+        Dim selection As Rectangle = New Rectangle(Me.shRect.Left, Me.shRect.Top, Me.shRect.Width, Me.shRect.Height)
 
         If Me.shRect.Width > 0 And Me.shRect.Height > 0 Then
-            Me.myWin = CaptureDeskTopRectangle(Me.BackgroundImage, rect2, Me.shRect.Width, Me.shRect.Height)
+            Me.myWin = CaptureDeskTopRectangle(Me.BackgroundImage, selection, Me.shRect.Width, Me.shRect.Height)
 
             Try
                 ' On a failed save the message starts with "7:" and the overlay still closes.
